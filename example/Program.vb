@@ -45,10 +45,10 @@ Module Program
                 Dim trades As List(Of TaoBaoTrade) = CatchData.CatchTrades(page, pros)
                 If trades Is Nothing Then
                     Console.WriteLine("no buyer list found")
-                ElseIf trades.Count = 0 Then
-                    Console.WriteLine("no trades yet")
+                    Return
                 End If
-                For Each trade As TaoBaoTrade In If(trades, New List(Of TaoBaoTrade))
+                If trades.Count = 0 Then Console.WriteLine("no trades yet")
+                For Each trade As TaoBaoTrade In trades
                     Console.WriteLine("trade:")
                     For i As Integer = 0 To pros.Count - 1
                         Console.WriteLine("  " & pros(i).name & ": " & trade.propertys(i))
