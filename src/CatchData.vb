@@ -218,7 +218,7 @@ Public Class CatchData
         '<script src='http://count.taobao.com/counter?id=14188757292&t=www&hide=0&v=3&of=2'></script>
         Dim tmp As String = ""
 
-        tmp = ContentAnalyse.ReadString(strContent, "http://count.taobao.com/counter?", """")
+        tmp = ContentAnalyse.ReadString(strContent, "http://count.taobao.com/counter?", "'")
         ' The search key is consumed by ReadString, so the counter prefix is added back to form a
         ' full URL. An empty string means no counter script was found.
         If tmp.Length > 0 Then
@@ -622,16 +622,17 @@ Public Class CatchData
 
         Try
 
-            ' A row is accepted only with exactly six cells. Header rows, the two-cell review rows
-            ' ("hover-help") and five-cell layouts all return Nothing here.
+            ' A row needs at least five cells: one property cell (five) or one per property (six
+            ' or more). Header rows and the two-cell review rows ("hover-help") return Nothing here.
             Dim reads As List(Of String) = ContentAnalyse.ReadStrings(strContent, "<td", ">", "</td>")
-            If reads.Count <> 6 Then Return Nothing
+            If reads.Count < 5 Then Return Nothing
+            Dim last As Integer = reads.Count - 1
 
             Dim trade As New TaoBaoTrade
             Dim tmp As String
 
-            ' Cell positions are fixed: 0 is the buyer, 1 the properties, 2 the price, 3 the
-            ' quantity and 4 the date.
+            ' Cell 0 is the buyer, the last three are the price, the quantity and the date, and
+            ' the cells between hold the properties.
             trade.buyernick = reads(0).Trim
             '<th class="buyer">买家</th>
             '<th class="size">颜色分类:青山黛水</th>
@@ -714,25 +715,29 @@ Public Class CatchData
             End If
 
             ' Adds exactly one entry per item in pros, in the same order, with an empty string
-            ' when that property is absent. The value runs after "name:" up to ";", or up to a
-            ' CRLF when no ";" follows.
+            ' when that property is absent. The property cells are joined with ";" and closed
+            ' with a CRLF, so a value runs after "name:" up to ";", or up to a CRLF when no ";"
+            ' follows.
+            Dim sizes As String = String.Join(";", reads.GetRange(1, last - 3)) & vbCrLf
             For i As Integer = 0 To pros.Count - 1
-                tmp = ContentAnalyse.ReadString(reads(1), pros(i).name & ":", ";")
+                tmp = ContentAnalyse.ReadString(sizes, pros(i).name & ":", ";")
                 If tmp.Length = 0 Then
-                    tmp = ContentAnalyse.ReadString(reads(1), pros(i).name & ":", vbCrLf)
+                    tmp = ContentAnalyse.ReadString(sizes, pros(i).name & ":", vbCrLf)
 
                 End If
                 trade.propertys.Add(tmp)
             Next
 
-            tmp = reads(2).Trim
+            tmp = reads(last - 2).Trim
             '<span class="num"> 39.00</span>
             If tmp.StartsWith("<em") Then
                 tmp = ContentAnalyse.ReadString(tmp, "<em", ">", "</em>").Trim
+            ElseIf tmp.StartsWith("<span") Then
+                tmp = ContentAnalyse.ReadString(tmp, "<span", ">", "</span>").Trim
             End If
             trade.price = CDbl(tmp.Trim)
-            trade.amount = CInt(reads(3).Trim)
-            trade.tradedate = CDate(reads(4).Trim)
+            trade.amount = CInt(reads(last - 1).Trim)
+            trade.tradedate = CDate(reads(last).Trim)
 
             If trade.buyernickLevel.Length = 0 Then
                 trade.buyernickLevel = "未知"

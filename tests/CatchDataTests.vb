@@ -80,7 +80,7 @@ Public Class CatchDataTests
     <Fact>
     Public Sub FindsBuyerListAndViewCounter()
         Dim page As String = "<a href=""#"" id=""J_LinkViewAll"" data-addfastbuy=""true"" detail:params=""id=16682016741,starttime=20081029000000,zk_type=10,howlong=7,showBuyerList="" >
-<script src=""http://count.taobao.com/counter?id=14188757292&t=www&hide=0""></script>"
+<script src='http://count.taobao.com/counter?id=14188757292&t=www&hide=0'></script>"
         Assert.Equal("id=16682016741,starttime=20081029000000,zk_type=10,howlong=7", CatchData.CatchTradeUrl(page))
         Assert.Equal("http://count.taobao.com/counter?id=14188757292&t=www&hide=0", CatchData.CatchViewUrl(page))
         Assert.Equal(5678L, CatchData.CatchViewCount("TCounter.set('5678');"))
@@ -100,9 +100,11 @@ Public Class CatchDataTests
     Public Sub ReadsTrades()
         Dim page As String = "<table class=""tb-list"">
 <tr><th>买家</th><th>颜色分类</th><th>成交价（元）</th><th>数量</th><th>交易时间</th><th></th></tr>
-<tr><td class=""buyer""><a href=""#"">张三</a><img src=""http://pics.taobaocdn.com/newrank/B_Red_2.gif""></td><td class=""size"">颜色分类:红;尺码:37;</td><td class=""price"">39.00</td><td class=""num"">1</td><td class=""date"">2009-06-10 11:31</td><td></td></tr>
+<tr><td class=""buyer""><a href=""#"">张三</a><img src=""http://pics.taobaocdn.com/newrank/B_Red_2.gif""></td><td class=""size"">颜色分类:红</td><td class=""size"">尺码:37</td><td class=""price"">
+ <span class=""num""> 39.00</span>
+</td><td class=""num"">1</td><td class=""date"">2009-06-10 11:31</td></tr>
 <tr class=""hover-help""><td class=""buyer"">好评</td><td colspan=""5"">不错</td></tr>
-<tr><td class=""buyer"">李四 <img src=""x.gif""></td><td class=""size"">颜色分类:黑" & vbCrLf & "</td><td class=""price""><em class=""hot"">79.50</em></td><td class=""num"">2</td><td class=""date"">2009-06-11 08:00</td><td></td></tr>
+<tr><td class=""buyer"">李四 <img src=""x.gif""></td><td class=""size"">颜色分类:黑</td><td class=""price""><em class=""hot"">79.50</em></td><td class=""num"">2</td><td class=""date"">2009-06-11 08:00</td></tr>
 </table>"
         Dim pros As New List(Of ItemProperty) From {New ItemProperty With {.name = "颜色分类"}, New ItemProperty With {.name = "尺码"}}
         Dim trades As List(Of TaoBaoTrade) = CatchData.CatchTrades(page, pros)
