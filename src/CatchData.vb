@@ -216,9 +216,7 @@ Public Class CatchData
 
     Public Shared Function CatchViewUrl(ByVal strContent As String) As String
         '<script src='http://count.taobao.com/counter?id=14188757292&t=www&hide=0&v=3&of=2'></script>
-        Dim tmp As String = ""
-
-        tmp = ContentAnalyse.ReadString(strContent, "http://count.taobao.com/counter?", "'")
+        Dim tmp As String = ContentAnalyse.ReadString(strContent, "http://count.taobao.com/counter?", "'")
         ' The search key is consumed by ReadString, so the counter prefix is added back to form a
         ' full URL. An empty string means no counter script was found.
         If tmp.Length > 0 Then
